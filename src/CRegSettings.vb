@@ -8,17 +8,20 @@ Namespace ClassLibrary1
 <System.ComponentModel.EditorBrowsableAttribute(System.ComponentModel.EditorBrowsableState.Advanced)> Public Class CRegSettings
 
     Private Declare Function lstrlen Lib "kernel32" Alias "lstrlenA" (ByVal lpString As String) As Integer
+    ' Mono cannot pass Nothing through a VB String parameter, which it copies back: names that may be
+    ' Nothing go as plain LPStr, and the size query passes its null buffer as IntPtr.Zero.
     ''' <summary>
     ''' The ANSI entry points are used, so strings are marshalled as single-byte text.
     ''' </summary>
     Private Declare Function RegOpenKeyEx Lib "advapi32.dll" Alias "RegOpenKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal ulOptions As Integer, ByVal samDesired As Integer, ByRef phkResult As Integer) As Integer
-    Private Declare Function RegCreateKeyEx_Long Lib "advapi32.dll" Alias "RegCreateKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal Reserved As Integer, ByVal lpClass As String, ByVal dwOptions As Integer, ByVal samDesired As Integer, ByRef lpSecurityAttributes As Integer, ByRef phkResult As Integer, ByRef lpdwDisposition As Integer) As Integer
-    Private Declare Function RegQueryValueEx_String Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer
-    Private Declare Function RegSetValueEx_String Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByVal lpData As String, ByVal cbData As Integer) As Integer
-    Private Declare Function RegSetValueEx_Byte Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByRef lpData As Byte, ByVal cbData As Integer) As Integer
-    Private Declare Function RegSetValueEx_Long Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByRef lpData As Integer, ByVal cbData As Integer) As Integer
+    Private Declare Function RegCreateKeyEx_Long Lib "advapi32.dll" Alias "RegCreateKeyExA" (ByVal hKey As Integer, ByVal lpSubKey As String, ByVal Reserved As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpClass As String, ByVal dwOptions As Integer, ByVal samDesired As Integer, ByRef lpSecurityAttributes As Integer, ByRef phkResult As Integer, ByRef lpdwDisposition As Integer) As Integer
+    Private Declare Function RegQueryValueEx_Size Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As IntPtr, ByRef lpcbData As Integer) As Integer
+    Private Declare Function RegQueryValueEx_String Lib "advapi32.dll" Alias "RegQueryValueExA" (ByVal hKey As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpValueName As String, ByVal lpReserved As Integer, ByRef lpType As Integer, ByVal lpData As String, ByRef lpcbData As Integer) As Integer
+    Private Declare Function RegSetValueEx_String Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByVal lpData As String, ByVal cbData As Integer) As Integer
+    Private Declare Function RegSetValueEx_Byte Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByRef lpData As Byte, ByVal cbData As Integer) As Integer
+    Private Declare Function RegSetValueEx_Long Lib "advapi32.dll" Alias "RegSetValueExA" (ByVal hKey As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpValueName As String, ByVal Reserved As Integer, ByVal dwType As Integer, ByRef lpData As Integer, ByVal cbData As Integer) As Integer
     Private Declare Function RegDeleteKey Lib "advapi32.dll" Alias "RegDeleteKeyA" (ByVal hKey As Integer, ByVal lpSubKey As String) As Integer
-    Private Declare Function RegDeleteValue Lib "advapi32.dll" Alias "RegDeleteValueA" (ByVal hKey As Integer, ByVal lpValueName As String) As Integer
+    Private Declare Function RegDeleteValue Lib "advapi32.dll" Alias "RegDeleteValueA" (ByVal hKey As Integer, <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.LPStr)> ByVal lpValueName As String) As Integer
     Private Declare Function RegCloseKey Lib "advapi32.dll" (ByVal hKey As Integer) As Integer
 
     Private Declare Function RegEnumValue Lib "advapi32.dll" Alias "RegEnumValueA" (ByVal hKey As Integer, ByVal dwIndex As Integer, ByVal lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByVal xxx1 As Integer, ByVal xxx2 As Integer, ByVal xxx3 As Integer) As Integer
@@ -228,7 +231,7 @@ Namespace ClassLibrary1
             End If
             ' This first call passes no buffer and only learns the data size in nSize; the value
             ' is then read into a buffer of exactly that many spaces.
-            nRet = RegQueryValueEx_String(hSection, key, 0, nBuffer, sBuffer, nSize)
+            nRet = RegQueryValueEx_Size(hSection, key, 0, nBuffer, IntPtr.Zero, nSize)
             If nRet = 0 Then
                 ' A missing section, a missing value or a zero size all leave the default in
                 ' place.
@@ -330,10 +333,22 @@ Namespace ClassLibrary1
         SaveSettingB = SaveSetting_Renamed(Section, key, bVal)
     End Function
     Public Function SaveSetting_Renamed(ByVal Section As String, ByVal key As String, ByVal Setting As String) As Boolean
-        Dim oReg As RegistryKey
-        oReg = Registry.CurrentUser
-        oReg = oReg.CreateSubKey(SubKey(Section))
-        oReg.SetValue(key, Setting)
+        Dim hKey, hNewKey As Integer
+        Dim nRet, nDisposition As Integer
+
+        hKey = m_HKey
+        nRet = RegCreateKeyEx_Long(hKey, SubKey(Section), 0, vbNullString, _
+                    REG_OPTION_NON_VOLATILE, KEY_ALL_ACCESS, 0, _
+                    hNewKey, nDisposition)
+        If nRet = 0 Then  ' success
+            If key = "*" Then
+                key = vbNullString
+            End If
+            ' The size counts the terminating null of the text.
+            nRet = RegSetValueEx_String(hNewKey, key, 0, REG_SZ, Setting, Len(Setting) + 1)
+            RegCloseKey(hNewKey)
+        End If
+        SaveSetting_Renamed = (nRet = 0)
     End Function
 
     Public Function SaveBinary(ByVal Section As String, ByVal key As String, ByVal Setting() As Byte) As Boolean

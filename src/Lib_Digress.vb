@@ -17,7 +17,7 @@ Public Module Lib_Digress
     Public Declare Sub DM_Digress2_Long Lib "graphics.dll" Alias "DM_Digress2" (ByRef a As Integer, ByVal nBytes As Integer)
     Public Declare Sub DM_Digress2_Byte Lib "graphics.dll" Alias "DM_Digress2" (ByRef a As Byte, ByVal nBytes As Integer)
     Public Declare Sub DM_Digress2_Double Lib "graphics.dll" Alias "DM_Digress2" (ByRef a As Double, ByVal nBytes As Integer)
-    Public Declare Sub DM_Digress2_String Lib "graphics.dll" Alias "DM_Digress2" (ByRef S As String, ByVal NCharacters As Integer)
+    Public Declare Sub DM_Digress2_String Lib "graphics.dll" Alias "DM_Digress2" (ByVal S As String, ByVal NCharacters As Integer)
 
     Public Declare Sub DM_Digress3 Lib "graphics.dll" (ByRef LL As Integer)
 

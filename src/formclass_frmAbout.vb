@@ -5,7 +5,7 @@ Imports VB = Microsoft.VisualBasic
 Namespace ClassLibrary1
 Partial Public Class formclass_frmAbout
 	Inherits System.Windows.Forms.Form
-    Implements ZenraraForm
+    Implements rr.AmosForm
 	Private frmCopyrights As formclass_frmCopyrights
     ' Prefix for the help
     Private Const HelpPrefix As String = "c1-about-"
@@ -94,7 +94,7 @@ Partial Public Class formclass_frmAbout
 
 #Region "ZenraraForm Interface"
 
-    Public Overloads Function GetTooltipProvider() As System.Windows.Forms.ToolTip Implements ZenraraForm.GetTooltipProvider
+    Public Overloads Function GetTooltipProvider() As System.Windows.Forms.ToolTip Implements rr.AmosForm.GetTooltipProvider
         GetTooltipProvider = ToolTip1
     End Function
 

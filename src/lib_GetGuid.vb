@@ -57,7 +57,7 @@ Public Module lib_GetGuid
             GetGUID = strPart1 & strPart2 & strPart3
 
             For I = 0 To 7
-                strPart4 = strPart4 & Format(Hex(GuidObj.Data4(I)), "00")
+                strPart4 = strPart4 & Right("0" & Hex(GuidObj.Data4(I)), 2)
             Next I
             GetGUID = GetGUID & strPart4
             Exit Function
@@ -91,9 +91,9 @@ MyErrLbl:
 
     Public Structure GUID
         Dim Data1 As Integer
-        Dim Data2 As Integer
-        Dim Data3 As Integer
-        <VBFixedArray(7)> Dim Data4() As Byte
+        Dim Data2 As Short
+        Dim Data3 As Short
+        <VBFixedArray(7), System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValArray, SizeConst:=8)> Dim Data4() As Byte
         Public Sub Initialize()
             ReDim Data4(7)
         End Sub
