@@ -4,5 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build example/Example.vbproj
 dotnet build tests/Tests.vbproj
-MONO_IOMAP=all xvfb-run -a mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-    tests/bin/Debug/net48/Tests.dll -noappdomain
+# The tests run on a virtual display with a window manager (openbox), which tells programs which
+# window is active.
+export MONO_IOMAP=all RUNNER="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+xvfb-run -a sh -c 'openbox >/dev/null 2>&1 & sleep 1; exec mono "$RUNNER" tests/bin/Debug/net48/Tests.dll -noappdomain'

@@ -127,7 +127,8 @@ L0:
     End Sub
 
     Public Sub ShowContents()
-        Windows.Forms.Help.ShowHelp(m_ParentForm, m_chmFileName, Windows.Forms.HelpNavigator.TableOfContents)
+        ' The help file alone opens at its contents; Mono does nothing for a HelpNavigator.
+        Windows.Forms.Help.ShowHelp(m_ParentForm, m_chmFileName)
 
         bMainWindowUsed = True
     End Sub
