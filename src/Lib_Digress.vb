@@ -11,7 +11,7 @@ Public Module Lib_Digress
     Public Declare Sub DM_Digress1 Lib "graphics.dll" ()
 
     ''' <summary>
-    ''' All four declarations bind the same native entry point. Only the by-reference argument type
+    ''' All four declarations bind the same native entry point. Only the type of the first argument
     ''' differs, and the second argument is the byte or character count.
     ''' </summary>
     Public Declare Sub DM_Digress2_Long Lib "graphics.dll" Alias "DM_Digress2" (ByRef a As Integer, ByVal nBytes As Integer)

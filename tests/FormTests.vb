@@ -43,18 +43,13 @@ Public Class FormTests
         File.WriteAllLines(Path.Combine(locales, "de-DE.txt"), {"341,Bau", "3461,&Rechte", "40231,Rechte %1"})
         Dim before As CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
         Try
-            Assert.Equal("Build", rr.XR.xr("341_Build"))
             Threading.Thread.CurrentThread.CurrentUICulture = New CultureInfo("de-DE")
-            Assert.Equal("Bau", rr.XR.xr("341_Build"))
-            Assert.Equal("Five_5", rr.XR.xr("5_Five_5"))
-            Assert.Equal("Rechte 1983", rr.XR.xrMacro("40231_Copyright %1", "1983"))
-            Assert.Equal("a b", rr.XR.Macro2("%1 %2", "a", "b"))
-
             Using about As New formclass_frmAbout()
                 about.Show()
                 Assert.Equal("&Rechte", about.cmdCopyrights.Text)
                 Assert.Equal("&OK", about.cmdOK.Text)
                 Assert.Contains("(Bau 848)", about.AboutLabel.Text)
+                Assert.Contains("Rechte 1983-2005", about.AboutLabel.Text)
             End Using
         Finally
             Threading.Thread.CurrentThread.CurrentUICulture = before

@@ -45,11 +45,8 @@ namespace WebTests
             server = Process.Start(start);
             Url = "http://127.0.0.1:" + port + "/Archives/ArchivesInfoAsk.aspx";
 
-            string database = Path.Combine(copy, "App_Data/dalrebex.db");
-            Until(() => File.Exists(database) && new FileInfo(database).Length > 0);
-            Thread.Sleep(500);
-            Fill("Data Source=" + database + ";Version=3");
             Until(() => Get("") != null);
+            Fill("Data Source=" + Path.Combine(copy, "App_Data/dalrebex.db") + ";Version=3");
         }
 
         private void Fill(string connectionString)
@@ -99,7 +96,7 @@ namespace WebTests
         {
             try
             {
-                using (var client = new WebClient { Encoding = System.Text.Encoding.UTF8 })
+                using (var client = new WebClient { Encoding = System.Text.Encoding.UTF8, Proxy = null })
                 {
                     return client.DownloadString(Url + query);
                 }
