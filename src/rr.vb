@@ -51,7 +51,7 @@ Public Module XRStrings
         Dim table As String = ClassLibrary1.GetPaths.GetLocalesPath() & Globalization.CultureInfo.CurrentUICulture.Name & ".txt"
         If i > 0 AndAlso su.file_exists(table) Then
             Dim key As String = s.Substring(0, i) & ","
-            For Each line As String In IO.File.ReadAllLines(table)
+            For Each line As String In IO.File.ReadLines(table)
                 If line.StartsWith(key, StringComparison.Ordinal) Then Return line.Substring(key.Length)
             Next
         End If

@@ -42,8 +42,8 @@ Public Module su
     ''' "" stays ""; otherwise s ends with exactly one separator.
     ''' </summary>
     Public Function append_separator(ByVal s As String) As String
-        Dim t As String = s.TrimEnd("\"c, "/"c)
         If s = "" Then Return s
+        Dim t As String = s.TrimEnd("\"c, "/"c)
         If t.Length < s.Length Then Return t & s.Substring(t.Length, 1)
         Return s & IO.Path.DirectorySeparatorChar
     End Function

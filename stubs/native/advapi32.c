@@ -144,14 +144,12 @@ static int read_value(const char *file, int *type, char *name, unsigned char **d
     return 1;
 }
 
-/* The sorted names of the subkeys (folders) or value files ("=" names) of a key. */
-static int list_entries(int hkey, int values, char ***names)
+/* The sorted names of the subkeys (folders) or value files ("=" names) in a key's folder. */
+static int list_entries(const char *path, int values, char ***names)
 {
-    char path[PATH_SIZE], entry[PATH_SIZE + 256];
+    char entry[PATH_SIZE + 256];
     int n = 0;
     *names = NULL;
-    if (!key_folder(hkey, path))
-        return -1;
     DIR *d = opendir(path);
     struct dirent *e;
     if (!d)
@@ -271,22 +269,19 @@ int RegDeleteKeyA(int hkey, const char *sub)
 {
     char path[PATH_SIZE];
     char **names;
-    int handle, n;
+    int n;
     if (!key_folder(hkey, path))
         return ERROR_INVALID_HANDLE;
     if (!sub || !*sub || !walk(path, sub, 0, NULL))
         return ERROR_FILE_NOT_FOUND;
-    if (new_handle(path, &handle) != ERROR_SUCCESS)
-        return ERROR_OUTOFMEMORY;
-    n = list_entries(handle, 0, &names);
+    n = list_entries(path, 0, &names);
     free_entries(names, n);
     if (n == 0) {
-        n = list_entries(handle, 1, &names);
+        n = list_entries(path, 1, &names);
         for (int i = 0; i < n; i++)
             unlink(names[i]);
         free_entries(names, n);
     }
-    RegCloseKey(handle);
     return rmdir(path) == 0 ? ERROR_SUCCESS : ERROR_ACCESS_DENIED;
 }
 
@@ -294,9 +289,9 @@ int RegDeleteKeyA(int hkey, const char *sub)
 int RegEnumValueA(int hkey, int index, char *name, int *length, int *reserved, int *type,
                   unsigned char *data, int *size)
 {
-    char **files, stored[256];
+    char path[PATH_SIZE], **files, stored[256];
     unsigned char *value;
-    int t, n, count = list_entries(hkey, 1, &files);
+    int t, n, count = key_folder(hkey, path) ? list_entries(path, 1, &files) : -1;
     if (count < 0)
         return ERROR_INVALID_HANDLE;
     int rc = ERROR_NO_MORE_ITEMS;
@@ -315,8 +310,8 @@ int RegEnumValueA(int hkey, int index, char *name, int *length, int *reserved, i
 
 int RegEnumKeyA(int hkey, int index, char *name, int size)
 {
-    char **keys;
-    int count = list_entries(hkey, 0, &keys);
+    char path[PATH_SIZE], **keys;
+    int count = key_folder(hkey, path) ? list_entries(path, 0, &keys) : -1;
     if (count < 0)
         return ERROR_INVALID_HANDLE;
     int rc = ERROR_NO_MORE_ITEMS;
