@@ -50,20 +50,27 @@ Public Class CContextHelper
                 m_chmFileName = GetPaths.GetHelpPath & m_NameRoot & ".chm"
 
                 fh = FreeFile()
-                FileOpen(fh, GetPaths.GetHelpPath & m_NameRoot & ".ContextID", OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+                Try
+                    FileOpen(fh, GetPaths.GetHelpPath & m_NameRoot & ".ContextID", OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
 
-                Do While Not EOF(fh)
-                    LineFromFile = LineInput(fh)
-                    NChars = InStr(LineFromFile, ",")
-                    ' Each line is "id,name" split at the first comma. A line with no comma makes
-                    ' NChars 0, and Left with -1 throws.
-                    S1 = Left(LineFromFile, NChars - 1)
-                    S2 = Mid(LineFromFile, NChars + 1)
-                    ' StringDictionary keys are case-insensitive, and Add throws on a duplicate
-                    ' ID.
-                    colContextID.Add(S1, S2)
-                Loop
-                FileClose(fh)
+                    Do While Not EOF(fh)
+                        LineFromFile = LineInput(fh)
+                        NChars = InStr(LineFromFile, ",")
+                        ' Each line is "id,name" split at the first comma. A line with no comma makes
+                        ' NChars 0, and Left with -1 throws.
+                        S1 = Left(LineFromFile, NChars - 1)
+                        S2 = Mid(LineFromFile, NChars + 1)
+                        ' StringDictionary keys are case-insensitive, and Add throws on a duplicate
+                        ' ID.
+                        colContextID.Add(S1, S2)
+                    Loop
+                Catch
+                    ' No root is kept after a failed read, so the next call reads the file again.
+                    m_NameRoot = ""
+                    Throw
+                Finally
+                    FileClose(fh)
+                End Try
             End If
         End If
     End Sub
@@ -82,11 +89,11 @@ Public Class CContextHelper
     End Function
 
     Public Function HtmFileNameFromContextID(ByVal sContextID As String) As String
-        ' Any error, such as calling before GetContextIDs has created the dictionary, returns
-        ' Nothing.
+        ' An ID that is not in the dictionary returns "". Any error, such as calling before
+        ' GetContextIDs has created the dictionary, returns Nothing.
         On Error GoTo L0
 
-        HtmFileNameFromContextID = colContextID.Item(sContextID) & ".htm"
+        HtmFileNameFromContextID = If(colContextID.ContainsKey(sContextID), colContextID.Item(sContextID) & ".htm", "")
 L0:
     End Function
 

@@ -89,7 +89,8 @@ Public Class CPathDivide
 
     Public ReadOnly Property NamePlusExtension() As String
         Get
-            ' The period is always inserted, so an empty extension yields a name ending in ".".
+            ' The period goes in only before an extension.
+            If mExtension = "" Then Return mNameOnly
             Return mNameOnly & "." & mExtension
         End Get
     End Property

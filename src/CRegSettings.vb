@@ -267,9 +267,8 @@ Namespace ClassLibrary1
         EnumerateValues = ErrorCode
         hKey = m_HKey
         sBuffer = SubKey(Section)
-        ' Opening requests full access, so a caller without write rights on the section gets
-        ' ErrorCode.
-        nRet = RegOpenKeyEx(hKey, sBuffer, 0, KEY_ALL_ACCESS, hSection)
+        ' Opening requests read access only, so a caller without write rights can enumerate.
+        nRet = RegOpenKeyEx(hKey, sBuffer, 0, KEY_READ, hSection)
         If nRet = 0 Then  'success
             sBuffer = New String(Chr(0), 2000)
             nSize = Len(sBuffer)
@@ -300,7 +299,7 @@ Namespace ClassLibrary1
         EnumerateKeys = ErrorCode
         hKey = m_HKey
         sBuffer = SubKey(Section)
-        nRet = RegOpenKeyEx(hKey, sBuffer, 0, KEY_ALL_ACCESS, hSection)
+        nRet = RegOpenKeyEx(hKey, sBuffer, 0, KEY_READ, hSection)
         If nRet = 0 Then  'success
             ' Key names are at most 255 characters, so 256 leaves room for the terminating null.
             sBuffer = New String(Chr(0), 256)

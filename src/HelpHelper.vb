@@ -70,9 +70,9 @@ Public Class HelpHelper
 
                 If ContextIdentifier <> 0 And ContextIdentifier <> 999 Then
                     Dim strHtmFileName As String = mContextHelper.HtmFileNameFromContextID(CStr(ContextIdentifier))
-                    ' A bare ".htm" means the ID mapped to no file name, so lookup falls through
-                    ' to the later rules.
-                    If strHtmFileName.ToLower <> ".htm" Then
+                    ' An empty name (the ID is not in the ID file) or a bare ".htm" (the ID maps to
+                    ' no file name) means no page, so lookup falls through to the later rules.
+                    If strHtmFileName <> "" AndAlso strHtmFileName.ToLower <> ".htm" Then
                         Return strHtmFileName
                     End If
                 End If

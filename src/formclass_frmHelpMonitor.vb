@@ -58,6 +58,8 @@ Partial Public Class formclass_frmHelpMonitor
 			Timer1.Interval = 100
 			Timer1.Enabled = True
 			checkKeepOnTop.CheckState = System.Windows.Forms.CheckState.Checked
+			' The handler ignores that change during set-up, so the window is put on top here.
+			really_bring_to_top_noactivate(Me, True)
 			
 			rr.LocalizeControls(Me)
 			
@@ -103,9 +105,9 @@ Partial Public Class formclass_frmHelpMonitor
 			CurrentF = System.Windows.Forms.Form.ActiveForm
 			C = HelpMonitorControl
 			
-			' Nothing refreshes, not even the form details, until HelpMonitorControl differs from
-			' the value seen on the last tick.
-			If C Is PreviousC Then
+			' Nothing refreshes until HelpMonitorControl or the active form differs from the one
+			' seen on the last tick, so the list always belongs to CurrentF.
+			If C Is PreviousC AndAlso CurrentF Is PreviousF Then
 				' no change detected since last time
 				Exit Sub
 			End If

@@ -112,6 +112,7 @@ Public Class HelpTests
         Assert.Equal("c1-about-copyrights.htm", h.HtmFileNameFromContextID("3461"))
         Assert.Equal("page,with,commas.htm", h.HtmFileNameFromContextID("7"))
         Assert.Equal("ms-its:" & mainHelp & "::\c1-about-copyrights.htm", h.msitsNameFromContextID("3461"))
+        Assert.Null(h.msitsNameFromContextID("9999"))
 
         h.SetParentWindow(0, New Form())
         h.ShowByContextID("3461")
