@@ -92,7 +92,7 @@ Partial Public Class formclass_frmAbout
 
 #End Region
 
-#Region "ZenraraForm Interface"
+#Region "AmosForm Interface"
 
     Public Overloads Function GetTooltipProvider() As System.Windows.Forms.ToolTip Implements rr.AmosForm.GetTooltipProvider
         GetTooltipProvider = ToolTip1
