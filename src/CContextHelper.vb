@@ -79,7 +79,7 @@ Public Class CContextHelper
         Dim t1 As String
 
         t1 = HtmFileNameFromContextID(sContextID)
-        If CBool(t1 = "") Then
+        If t1 = "" Then
             'do nothing
         Else
             ' For example, this gives "ms-its:" followed by the chm path, then "::\", then the
@@ -115,7 +115,7 @@ L0:
 
         s3 = HtmFileNameFromContextID(sContextID)
         ' Nothing also compares equal to "" here, so a failed lookup opens no help.
-        If CBool(s3 = "") Then
+        If s3 = "" Then
             'do nothing
             Return
         Else

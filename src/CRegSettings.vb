@@ -259,7 +259,6 @@ Namespace ClassLibrary1
         Dim hKey, hSection As Integer
         Dim nRet As Integer
         Dim nSize As Integer
-        Dim nNewLen As Integer
         Dim sBuffer As String
         Dim lReserved As Integer
 
@@ -272,7 +271,6 @@ Namespace ClassLibrary1
         If nRet = 0 Then  'success
             sBuffer = New String(Chr(0), 2000)
             nSize = Len(sBuffer)
-            nNewLen = 0
             ' The three zeros pass null pointers for type, data and data size, so only the name is
             ' fetched. On success nSize holds the name length without the null, which Left uses.
             nRet = RegEnumValue(hSection, ValueIndex, sBuffer, nSize, lReserved, 0, 0, 0)
@@ -291,7 +289,6 @@ Namespace ClassLibrary1
         Dim hKey, hSection As Integer
         Dim nRet As Integer
         Dim nSize As Integer
-        Dim nNewLen As Integer
         Dim sBuffer As String
         Dim lReserved As Integer
 
@@ -304,7 +301,6 @@ Namespace ClassLibrary1
             ' Key names are at most 255 characters, so 256 leaves room for the terminating null.
             sBuffer = New String(Chr(0), 256)
             nSize = Len(sBuffer)
-            nNewLen = 0
             nRet = RegEnumKey(hSection, ValueIndex, sBuffer, nSize)
             If nRet = 0 Then
                 EnumerateKeys = shorten_cstring$(sBuffer)
@@ -379,7 +375,6 @@ Namespace ClassLibrary1
     Public Function SaveDword(ByVal Section As String, ByVal key As String, ByVal LSetting As Integer) As Boolean
         Dim hKey, hNewKey As Integer
         Dim nRet, nDisposition As Integer
-        Dim nSize As Integer
 
         hKey = m_HKey
         nRet = RegCreateKeyEx_Long(hKey, SubKey(Section), 0, vbNullString, _

@@ -38,8 +38,7 @@ Namespace ClassLibrary1
         If iDecSep = -1 Then
             Return "0"
         Else
-            Const iPoundSign As Integer = AscW("#"c)
-            Return ChrW(iPoundSign) + "." + New String("0"c, s.Length - iDecSep - 1)
+            Return "#." + New String("0"c, s.Length - iDecSep - 1)
         End If
     End Function
 

@@ -77,8 +77,7 @@ Public Class GetPaths
     End Function
 
     Public Shared Function LogDirectory() As String
-        Dim s As String = su.GetAppDataPath
-        Return s
+        Return su.GetAppDataPath
     End Function
 
     Public Shared Function PluginsPath() As String
@@ -113,8 +112,7 @@ Public Class GetPaths
     End Function
 
     Public Shared Function DatabasePath() As String
-        Dim s As String = GetClientPath()
-        Return s
+        Return GetClientPath()
     End Function
 
     Public Shared Function GetHelpPath() As String

@@ -91,7 +91,6 @@ Partial Public Class formclass_frmHelpMonitor
 		Try
 			
 			Dim i As Integer
-			Dim j As Integer
 			Dim mysel As Integer
 			Dim C As System.Windows.Forms.Control
 			
@@ -171,7 +170,6 @@ Partial Public Class formclass_frmHelpMonitor
 	''' This returns "" when reading Text fails.
 	''' </summary>
 	Function DescriptiveString(ByVal C As Control) As String
-		Dim tstr As String
 		DescriptiveString = ""
 		
 		On Error GoTo L0
@@ -192,8 +190,6 @@ L0:
 		End If
 	End Function
 	Sub SetControlIDs(ByVal C As Control)
-		Dim i As String
-		
 		'UPGRADE_WARNING: Couldn't resolve default property of object DescriptiveString(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 		ControlCaption.Text = DescriptiveString(C)
 		ResourceID.Text = GetResourceID(C)

@@ -21,7 +21,7 @@ Public Module Lib_ComputerName
         L = MAX_COMPUTERNAME_LENGTH + 1
         S = New String("X"c, L + 1)
         I = GetComputerName(S, L)
-        If CBool(I = 0) Then
+        If I = 0 Then
             ComputerName = ""
         Else
             ComputerName = su.shorten_cstring(S)

@@ -37,7 +37,7 @@ Public Module lib_GetGuid
         Dim lngResult As Integer 'was long
         lngResult = CoCreateGuid(GuidObj)
 
-        If CBool(lngResult = S_OK) Then
+        If lngResult = S_OK Then
             strPart1 = Hex(GuidObj.Data1)
             intLen = Len(strPart1)
             a = Len(GuidObj.Data1)
